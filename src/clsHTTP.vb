@@ -21,6 +21,7 @@ Public Class clsHTTP
 
     Public Sub New(ByVal hlog As jLog)
         log = hlog
+        myProxy = get_proxy()
     End Sub
 
     ''' <summary>

@@ -37,7 +37,7 @@ Partial Public Class clsINI
                             s2 = Trim(Mid(sLine, n + 1))
                             ' Hashtable.Add throws on a repeated key, and the Catch then reports
                             ' the whole file as unreadable.
-                            valset.Add(UCase(s2), s1)
+                            valset.Add(UCase(s1), s2)
                         End If
                     End If
                 Loop Until sLine Is Nothing

@@ -203,7 +203,7 @@ Partial Module mdUtils
 			url = "file:///" & new_url
 		End If
 
-		nRet = ShellExecute(0, "open", url, vbNullString, vbNullString, SW_SHOWNORMAL)
+		nRet = ShellExecute(0, "open", url, "", "", SW_SHOWNORMAL)
 
 		OpenBrowser = nRet > ERROR_FILE_SUCCESS
 	End Function
