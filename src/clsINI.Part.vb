@@ -3,6 +3,7 @@ Partial Public Class clsINI
 	''' The value stored under a name, whatever its case; "" when there is none.
 	''' </summary>
 	Public Function getval(ByVal prop_name As String) As String
-		getval = CStr(valset(UCase(prop_name)))
+		getval = ""
+		If valset.ContainsKey(UCase(prop_name)) Then getval = valset(UCase(prop_name))
 	End Function
 End Class

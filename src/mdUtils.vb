@@ -229,7 +229,7 @@ Partial Module mdUtils
 	''' wrap y moves back a day: y = 86395 and Timer = 3 give y = -5 and 8 seconds elapsed.
 	''' </summary>
 	Public Sub jWait(ByRef x As Single)
-		Dim y As Single
+		Dim y As Double
 		y = Timer
 		Do While Timer - y < x
 			If Timer < y Then y = y - 86400
