@@ -217,11 +217,11 @@ Partial Friend Class frmMain
                         jWait(wtime)
                         hlog.Log("Re-Attempting the download")
                         hlog.Log("-----------------------")
-                        trynum += 1
                     Else
                         hlog.Log("Download encountered errors on " & error_count & " files")
                         hlog.Log("No more retries scheduled")
                     End If
+                    trynum += 1
 
                 End If
             End While

@@ -42,6 +42,7 @@ Module DownloadSite
 
     Private Sub Serve(ByVal s As NetworkStream, ByVal root As String)
         Dim request() As String = ReadLine(s).Split(" "c)
+        If request.Length < 2 Then Return ' a connection with no request
         Dim length As Integer = 0
         Dim header As String = ReadLine(s)
         Do While header <> ""
