@@ -9,4 +9,12 @@ MONO_REGISTRY_PATH=$(mktemp -d)
 mkdir -p "$MONO_REGISTRY_PATH/LocalMachine/software/bramelor/masechta"
 echo '<values><value name="Directory" type="string">TEMP</value></values>' > "$MONO_REGISTRY_PATH/LocalMachine/software/bramelor/masechta/values.xml"
 runner=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472" -name xunit.console.exe)
-xvfb-run -a mono "$runner" "$here/bin/Debug/net48/MasechtaDownloader.Tests.dll" -parallel none -noshadow "$@"
+out=$(mktemp)
+set +e
+xvfb-run -a mono "$runner" "$here/bin/Debug/net48/MasechtaDownloader.Tests.dll" -parallel none -noshadow "$@" | tee "$out"
+rc=${PIPESTATUS[0]}
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$out" |
+  while read -r total errors failed skipped; do
+    echo "$((total - errors - failed - skipped)) passed, $((errors + failed)) failed, $skipped skipped"
+  done
+exit "$rc"
