@@ -74,8 +74,10 @@ Public Class DownloadTests
             Dim form As frmMain = ShowMain(site, main)
             form.txtto.Text = "2"
             form.cbRetry.Checked = True
+            Dim watch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
             form.cmdRun.PerformClick()
             form.Close()
+            Assert.InRange(watch.Elapsed.TotalSeconds, 2 * 3 * 10 + 36, 200) ' 10 s before each retry, 36 s between passes
 
             Dim folder As String = Path.Combine(main, "Berachot")
             Assert.Equal({Path.Combine(folder, "berachot_002a.MP3")}, Directory.GetFiles(folder))
