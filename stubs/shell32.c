@@ -32,7 +32,8 @@ int SHGetPathFromIDList(int id, char *path)
     return 1;
 }
 
-/* Opens a file or URL; above 32 when it did, 2 when a file:/// target does not exist. */
+/* Opens a file or URL without waiting for the viewer; above 32 once xdg-open is started, 2 when a
+ * file:/// target does not exist. */
 int ShellExecuteA(int hwnd, const char *operation, const char *file, const char *parameters,
                   const char *directory, int show)
 {
@@ -53,7 +54,8 @@ int ShellExecuteA(int hwnd, const char *operation, const char *file, const char 
         if (access(path, F_OK) != 0)
             return 2;
     }
-    snprintf(command, sizeof command, "xdg-open '%s' >/dev/null 2>&1", file);
+    snprintf(command, sizeof command,
+             "command -v xdg-open >/dev/null && (xdg-open '%s' >/dev/null 2>&1 &)", file);
     return system(command) == 0 ? 33 : 31;
 }
 

@@ -136,12 +136,20 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub HelpOpensTheReadmeOfTheCurrentFolder()
+    Public Sub HelpOpensTheReadmeOfTheCurrentFolderWithoutWaitingForTheViewer()
         Dim form As frmMain = ShowMain()
-        Dim opened As String = Path.Combine(NewFolder(), "opened")
-        StandInCommand("xdg-open", "echo ""$1"" >> '" & opened & "'")
+        Dim folder As String = NewFolder()
+        Dim opened As String = Path.Combine(folder, "opened")
+        ' The viewer runs until the test lets it go (at most 30 s), then notes that it ended.
+        StandInCommand("xdg-open", "cd '" & folder & "'; echo ""$1"" >> opened; for i in $(seq 300); do [ -e release ] && break; sleep 0.1; done; echo ""$1"" >> ended")
         form.cmdHelp.PerformClick()
         form.mnuHelpHelp.PerformClick()
+        For i As Integer = 1 To 300
+            If File.Exists(opened) AndAlso File.ReadAllLines(opened).Length = 2 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.False(File.Exists(Path.Combine(folder, "ended")))
+        File.WriteAllText(Path.Combine(folder, "release"), "")
         Dim readme As String = "file:///" & Path.Combine(Environment.CurrentDirectory, "readme.html")
         Assert.Equal({readme, readme}, File.ReadAllLines(opened))
         form.Close()
