@@ -53,21 +53,24 @@ Public Class clsHTTP
                 ' The VB bound is the last index, so an upper bound of 32768 gives a 32769-byte
                 ' buffer.
                 Dim byteContent(myBufferSize - 1) As Byte
-                ' Read may return fewer bytes than asked and returns 0 only at end of stream, so
-                ' each pass writes exactly byteSize bytes.
-                Dim byteSize As Integer = responseStream.Read(byteContent, 0, byteContent.Length)
+                Try
+                    ' Read may return fewer bytes than asked and returns 0 only at end of stream, so
+                    ' each pass writes exactly byteSize bytes.
+                    Dim byteSize As Integer = responseStream.Read(byteContent, 0, byteContent.Length)
 
-                Do While byteSize > 0
+                    Do While byteSize > 0
 
-                    fs.Write(byteContent, 0, byteSize)
-                    byteSize = responseStream.Read(byteContent, 0, byteContent.Length)
-                    ' Keeps the window responsive between chunks; other UI events can run in the
-                    ' middle of the download.
-                    Application.DoEvents()
-                Loop
-                responseStream.Close()
+                        fs.Write(byteContent, 0, byteSize)
+                        byteSize = responseStream.Read(byteContent, 0, byteContent.Length)
+                        ' Keeps the window responsive between chunks; other UI events can run in the
+                        ' middle of the download.
+                        Application.DoEvents()
+                    Loop
+                Finally
+                    responseStream.Close()
 
-                fs.Close()
+                    fs.Close()
+                End Try
 
                 resp_category = "OK"
             Else
@@ -232,21 +235,24 @@ Public Class clsHTTP
         ' Create a Reader for the file
         Dim reader As New StreamReader(localFile)
 
-        ' Write the contents of the file to the server
-        Dim line As String = reader.ReadLine
-        Do Until line Is Nothing
-            writer.WriteLine(line)
-            line = reader.ReadLine
-        Loop
-
-        ' Close the reader and writer
-        reader.Close()
-        ' Closing the writer closes the request stream, which must happen before GetResponse; an
-        ' error reply then throws a WebException to the caller.
-        writer.Close()
+        Try
+            ' Write the contents of the file to the server
+            Dim line As String = reader.ReadLine
+            Do Until line Is Nothing
+                writer.WriteLine(line)
+                line = reader.ReadLine
+            Loop
+        Finally
+            ' Close the reader and writer
+            reader.Close()
+            ' Closing the writer closes the request stream, which must happen before GetResponse; an
+            ' error reply then throws a WebException to the caller.
+            writer.Close()
+        End Try
 
         ' Make the response
         Dim response As HttpWebResponse = request.GetResponse()
+        response.Close()
     End Sub
     ''' <summary>
     ''' Byte-copy counterpart of UploadFile, so binary content is sent unchanged; the 4096 bound
@@ -266,18 +272,21 @@ Public Class clsHTTP
         Dim fs As New FileStream(localFile, FileMode.Open)
 
         Dim byteContent(readBufferSize) As Byte
-        Dim byteSize As Integer = fs.Read(byteContent, 0, byteContent.Length)
+        Try
+            Dim byteSize As Integer = fs.Read(byteContent, 0, byteContent.Length)
 
-        Do While byteSize > 0
-            newStream.Write(byteContent, 0, byteSize)
-            byteSize = fs.Read(byteContent, 0, byteContent.Length)
-        Loop
-
-        fs.Close()
-        newStream.Close()
+            Do While byteSize > 0
+                newStream.Write(byteContent, 0, byteSize)
+                byteSize = fs.Read(byteContent, 0, byteContent.Length)
+            Loop
+        Finally
+            fs.Close()
+            newStream.Close()
+        End Try
 
         ' Make the response
         Dim response As HttpWebResponse = request.GetResponse()
+        response.Close()
     End Sub
 
     ''' <summary>
@@ -297,14 +306,16 @@ Public Class clsHTTP
 
             Dim Writer As New StreamWriter(localFile)
 
-            Dim line As String = Reader.ReadLine
-            Do Until line Is Nothing
-                Writer.WriteLine(line)
-                line = Reader.ReadLine
-            Loop
-
-            Reader.Close()
-            Writer.Close()
+            Try
+                Dim line As String = Reader.ReadLine
+                Do Until line Is Nothing
+                    Writer.WriteLine(line)
+                    line = Reader.ReadLine
+                Loop
+            Finally
+                Reader.Close()
+                Writer.Close()
+            End Try
         Catch wExc As WebException
             MsgBox(wExc.Message, MsgBoxStyle.Critical)
             ' Only a ProtocolError carries the server's reply, so the status code and description

@@ -46,6 +46,7 @@ Partial Public Class clsINI
                 ini = Nothing
             End If
         Catch ex As Exception
+            If Not ini Is Nothing Then ini.Close()
             ini = Nothing
             res = "error reading file " & FileName
         End Try

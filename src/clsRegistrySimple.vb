@@ -17,6 +17,7 @@ Public Class clsRegistrySimple
             ' gives False with an empty string.
             key = Registry.LocalMachine.OpenSubKey(RegPath)
             reg_obj = key.GetValue(RegSubKey)
+            key.Close()
 
             ' An absent value name returns False and leaves strValue unchanged.
             If Not reg_obj Is Nothing Then
@@ -43,6 +44,7 @@ Public Class clsRegistrySimple
             key = Registry.LocalMachine.OpenSubKey(RegPath, True)
 
             key.SetValue(RegSubKey, strValue)
+            key.Close()
             SetRegkeyStrValue = True
 
         Catch ex As Exception

@@ -241,7 +241,7 @@ Partial Friend Class frmMain
 		Dim blnReturn As Boolean = True
 
         If IsNumeric(txtFrom.Text) And IsNumeric(txtto.Text) Then
-            If CShort(txtFrom.Text) < 2 Or CShort(txtto.Text) < CShort(txtFrom.Text) Or CShort(txtto.Text) > max_page Then
+            If CDbl(txtFrom.Text) < 2 Or CDbl(txtto.Text) < CDbl(txtFrom.Text) Or CDbl(txtto.Text) > max_page Then
                 MsgBox("Invalid daf numbers range " & vbCrLf & "Please correct", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Input Error")
                 blnReturn = False
 			End If

@@ -42,6 +42,7 @@ Partial Class jLog
 			path = private_log_name
 		End If
 
+		If Not hlog Is Nothing Then hlog.Close()
 		hlog = Nothing
 		If Not listbox Is Nothing Then listbox.Items.Clear()
 

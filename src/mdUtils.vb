@@ -145,14 +145,15 @@ Partial Module mdUtils
 			If UBound(arrline) > 1 Then
 				sval = Trim(arrline(0))
 				sval = UCase(sval.Substring(0, 1)) & Mid(sval, 2)
-				cmb.Items.Insert(cnt, sval)
-				' Item data holds the line index so a choice maps back to the parallel arrays.
-				VB6.SetItemData(cmb, cnt, cnt)
-				sMasechet(cnt) = sval
+				Dim item As Short = cmb.Items.Add(sval)
+				' Item data holds the item's index into the parallel arrays, which skipped lines
+				' leave without gaps.
+				VB6.SetItemData(cmb, item, item)
+				sMasechet(item) = sval
 				' The trimmed text is converted to Short implicitly, so this field must be
 				' numeric.
-				page_to(cnt) = Trim(arrline(1))
-				page_to_side(cnt) = Trim(arrline(2).ToLower)
+				page_to(item) = Trim(arrline(1))
+				page_to_side(item) = Trim(arrline(2).ToLower)
 			End If
 		Next
 		cmb.SelectedIndex = 0
@@ -169,16 +170,20 @@ Partial Module mdUtils
 
 		Dim strTitle As String
 		strTitle = sTitle
+		' A copy of the title that stays until the dialog has closed.
+		Dim pTitle As IntPtr = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(strTitle)
 
 		With bi
 			.hWndOwner = CInt(frm.Handle.ToInt32)
-			.lpszTitle = lstrcat(strTitle, "")
+			' The whole address in a 32-bit process; its low half, without an overflow, in a 64-bit one.
+			.lpszTitle = BitConverter.ToInt32(BitConverter.GetBytes(pTitle.ToInt64), 0)
 
 			.ulFlags = BIF_RETURNONLYFSDIRS + BIF_DONTGOBELOWDOMAIN
 		End With
 
 		' return the result
 		lIDList = SHBrowseForFolder(bi)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(pTitle)
 
 		If lIDList Then
 			sPath = Space(MAX_PATH)

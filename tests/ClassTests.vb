@@ -46,15 +46,18 @@ Public Class ClassTests
             http.DownloadFile("notes.txt", site.Url & "notes.txt")
             Assert.Equal({"first line", "second line"}, File.ReadAllLines("notes.txt"))
 
-            File.WriteAllLines("up.txt", {"one", "two"})
-            http.UploadFile("up.txt", site.Url & "uploads/up.txt")
-            Assert.Equal({"one", "two"}, File.ReadAllLines(Path.Combine(site.Folder, "uploads", "up.txt")))
+            ' More uploads than the two connections a host gets at once.
+            For i As Integer = 1 To 3
+                File.WriteAllLines("up.txt", {"one", "two", i.ToString()})
+                http.UploadFile("up.txt", site.Url & "uploads/up.txt")
+                Assert.Equal({"one", "two", i.ToString()}, File.ReadAllLines(Path.Combine(site.Folder, "uploads", "up.txt")))
 
-            Dim bytes(10000) As Byte
-            Call New Random().NextBytes(bytes)
-            File.WriteAllBytes("up.bin", bytes)
-            http.UploadFileBinary("up.bin", site.Url & "uploads/up.bin")
-            Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(site.Folder, "uploads", "up.bin")))
+                Dim bytes(10000) As Byte
+                Call New Random().NextBytes(bytes)
+                File.WriteAllBytes("up.bin", bytes)
+                http.UploadFileBinary("up.bin", site.Url & "uploads/up.bin")
+                Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(site.Folder, "uploads", "up.bin")))
+            Next
         End Using
     End Sub
 
@@ -90,6 +93,13 @@ Public Class ClassTests
         Call New jLog(file).close()
         Assert.DoesNotContain("x", IO.File.ReadAllText(file))
         Assert.Contains("Started log", IO.File.ReadAllText(file))
+
+        Dim log As New jLog(file)
+        log.Init(file)
+        log.Log("reopened")
+        log.close()
+        Assert.Equal(3, Split(IO.File.ReadAllText(file), "Started log").Length - 1) ' the fresh log's header, then one each for the two opens
+        Assert.EndsWith("  :reopened", IO.File.ReadAllText(file).TrimEnd())
     End Sub
 
     <Fact>

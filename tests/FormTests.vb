@@ -1,9 +1,10 @@
 Imports System.Diagnostics
 
 Public Class FormTests
-    Private Shared Function ShowMain() As frmMain
+    Private Shared Function ShowMain(Optional ByVal list() As String = Nothing) As frmMain
         ResetSaveDir()
         NewRunFolder()
+        If list IsNot Nothing Then File.WriteAllLines("DafYomiList.txt", list)
         Dim form As New frmMain
         form.Show()
         Return form
@@ -49,6 +50,13 @@ Public Class FormTests
         Assert.Equal("2", form.txtFrom.Text)
         Assert.Equal(Split(File.ReadAllLines("DafYomiList.txt")(2), ",")(1).Trim(), form.txtto.Text)
         Assert.True(form.cmdRun.Enabled)
+        form.Close()
+
+        ' A blank or short line leaves no gap between the tractates and their last dafim.
+        form = ShowMain({"", "berachot, 64, a", "shabbat", "eruvin, 105, a"})
+        Assert.Equal({"Berachot", "Eruvin"}, form.cmbMas.Items.Cast(Of String)())
+        form.cmbMas.SelectedIndex = 1
+        Assert.Equal("105", form.txtto.Text)
         form.Close()
     End Sub
 
