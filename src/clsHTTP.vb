@@ -31,7 +31,7 @@ Public Class clsHTTP
     ''' </summary>
     Public Sub DownloadFileBinary(ByVal localFile As String, ByVal downloadUrl As String, ByRef resp_category As String, ByRef resp_msg As String)
         ' Make the request
-        Dim AllowReadStreamBuffering As Integer = 32768
+        Dim readBufferSize As Integer = 32768
         Try
             Dim request As HttpWebRequest = WebRequest.Create(downloadUrl)
             request.Method = "GET"
@@ -49,10 +49,9 @@ Public Class clsHTTP
                 Dim fs As New FileStream(localFile, FileMode.Create)
 
                 'Read the bytes in responseStream and copy them to content.  
-                Dim myBufferSize As Integer = AllowReadStreamBuffering + 1
                 ' The VB bound is the last index, so an upper bound of 32768 gives a 32769-byte
                 ' buffer.
-                Dim byteContent(myBufferSize - 1) As Byte
+                Dim byteContent(readBufferSize) As Byte
                 Try
                     ' Read may return fewer bytes than asked and returns 0 only at end of stream, so
                     ' each pass writes exactly byteSize bytes.
@@ -77,11 +76,10 @@ Public Class clsHTTP
                 map_response_status(response, resp_category, resp_msg)
             End If
         Catch ex As WebException
-            Dim theWEx As WebException = ex
             ' Response is Nothing when no reply arrived, for example a failed name lookup or
             ' refused connection; otherwise the server's error status is mapped like a normal
             ' reply.
-            Dim resp As HttpWebResponse = theWEx.Response
+            Dim resp As HttpWebResponse = ex.Response
             If resp Is Nothing Then
                 resp_category = "NO CONNECTION"
                 resp_msg = ex.Message
@@ -101,10 +99,8 @@ Public Class clsHTTP
     ''' </summary>
     Public Sub map_response_status(ByVal resp As System.Net.HttpWebResponse, ByRef out_category As String, ByRef out_msg As String)
         out_msg = resp.StatusDescription & "  (" & resp.StatusCode & ") "
-        Dim metStatus As System.Net.HttpStatusCode
-        metStatus = resp.StatusCode
         ' A 408 becomes REDO so the caller can retry; any code not listed becomes FAILED OTHER.
-        Select Case metStatus
+        Select Case resp.StatusCode
             Case System.Net.HttpStatusCode.OK
                 out_category = "OK"
                 out_msg = "OK"
@@ -138,12 +134,11 @@ Public Class clsHTTP
         Dim theProxy As String
         Dim theUserName As String
         Dim thePassword As String
-        Dim num_requests As Short = 0
         Dim rq As System.Net.HttpWebRequest
         Try
             log.Log("Obtaining a web request to daf yomi so we can look at the proxy")
             ' create an empty request for the download site
-            rq = System.Net.WebRequest.Create("http://download.dafyomi.org/content/dafyomi")
+            rq = System.Net.WebRequest.Create(cgDafYomiURL)
             ' the actual properties should be there now.
 
             log.Log("Obtaining the default proxy wrapper")
@@ -156,7 +151,7 @@ Public Class clsHTTP
                 ' see what the proxy address is for the url we are actually using
                 Dim def_proxy As System.Uri
                 Dim targetURI As System.Uri
-                targetURI = New System.Uri("http://download.dafyomi.org/content/dafyomi")
+                targetURI = New System.Uri(cgDafYomiURL)
                 ' GetProxy returns the proxy chosen for this URI, or the URI itself when the host
                 ' is bypassed.
                 def_proxy = p_wrapper.GetProxy(targetURI)
@@ -187,11 +182,8 @@ Public Class clsHTTP
                     thePassword = ini.getval("Password")
 
                     If Not theProxy.Equals(String.Empty) Then
-                        Dim theAddress As Uri
                         ' Text that is not an absolute URI throws here and ends in the Catch.
-                        theAddress = New Uri(theProxy)
-
-                        new_proxy.Address = theAddress
+                        new_proxy.Address = New Uri(theProxy)
                     End If
                     ' Credentials are attached only when both values are non-empty; a UserName
                     ' with a blank Password gives a proxy without credentials.
@@ -201,7 +193,7 @@ Public Class clsHTTP
 
                     End If
                 Else
-                    log.Log("***Failed to read Proxy file: MasechtaDownloaderProxy.txt")
+                    log.Log("***Failed to read Proxy file: " & cProxyFile)
                 End If
 
             End If
@@ -325,7 +317,7 @@ Public Class clsHTTP
                 'The server returned a protocol error
                 'Get HttpWebResponse so you can check the HTTP status code
                 'or headers
-                MsgBox("Status Code : " & CType(CType(wExc.Response, HttpWebResponse).StatusCode, Integer))
+                MsgBox("Status Code : " & CType(wExc.Response, HttpWebResponse).StatusCode)
                 MsgBox("Status Description : " & CType(wExc.Response, HttpWebResponse).StatusDescription)
 
             End If
