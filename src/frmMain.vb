@@ -58,44 +58,44 @@ Partial Friend Class frmMain
 
 	Private Sub cmdBrowse_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowse.Click
 
-        Dim sFile As String = BrowseFolders(Me, "Please pick a main folder under which the Masechta folder and files will be stored:")
-		If sFile <> "" Then
-			txtDir.Text = sFile
+        Dim sFolder As String = BrowseFolders(Me, "Please pick a main folder under which the Masechta folder and files will be stored:")
+		If sFolder <> "" Then
+			txtDir.Text = sFolder
 			cmdRun.Enabled = True
 		End If
 	End Sub
 
     Private Sub cmdRun_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRun.Click
-        Dim url As String
+        Dim prefix As String
         Dim nfrom, nto As Short
 
         If Not validate_form() Then Exit Sub
 
-        url = Trim(txtURL.Text.ToLower())
+        prefix = Trim(txtURL.Text.ToLower())
         nfrom = txtFrom.Text
         nto = txtto.Text
 
         Dim Sdir As String = Trim(txtDir.Text)
         'save this in the registry
         If UCase(gSaveDir) <> UCase(Sdir) Then
-            cReg.SetRegkeyStrValue("SOFTWARE\Bramelor\Masechta", "Directory", Sdir)
+            cReg.SetRegkeyStrValue(cgRegPath, cgRegSubKey, Sdir)
         End If
 
         cmdRun.Enabled = False
         hlog.set_listbox(lbLog)
 
-        GetFiles(url, nfrom, nto)
+        GetFiles(prefix, nfrom, nto)
         cmdRun.Enabled = True
 
     End Sub
 
     Private Function check_install() As Boolean
         Dim blnreturn As Boolean = True
-        Dim sDafYomiFile As String = CurDir() & "\DafYomiList.txt"
-        Dim sReadMe As String = CurDir() & "\readme.html"
+        Dim sDafYomiFile As String = CurDir() & "\" & cgMasechtotListFile
+        Dim sReadMe As String = CurDir() & "\" & cgHelpFile
 
         If fso.FileExists(sDafYomiFile) And fso.FileExists(sReadMe) Then
-            blnreturn = cReg.GetRegkeyValue("SOFTWARE\Bramelor\Masechta", "Directory", gSaveDir)
+            blnreturn = cReg.GetRegkeyValue(cgRegPath, cgRegSubKey, gSaveDir)
             If gSaveDir = "TEMP" Then gSaveDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         Else
             blnreturn = False
@@ -109,7 +109,7 @@ Partial Friend Class frmMain
     End Function
 
     Private Sub get_fnames(ByRef num As Short, ByRef masechet As String, ByRef music As String, ByRef prefix As String, ByRef suffix As String, ByRef save_dir As String, ByRef strURL As String, ByRef save_as As String)
-        Dim slash_loc As String
+        Dim masechet_dir As String
         Dim fnum As String
         Dim fname As String
         Dim mt As String
@@ -121,21 +121,21 @@ Partial Friend Class frmMain
 
         fname = prefix & "_" & fnum & suffix & "." & music
 
-        strURL = "http://download.dafyomi.org/content/dafyomi/" & mt & "/" & masechet & "/" & fname
+        strURL = cgDafYomiURL & "/" & mt & "/" & masechet & "/" & fname
 
         'save as
         dest = save_dir
         If Strings.Right(dest, 1) <> "\" Then dest = dest & "\"
-        slash_loc = dest & masechet
+        masechet_dir = dest & masechet
 
         'make sure this directory is there - and create it if it is not there
         If Not bCheckDir Then
-            If Not fso.FolderExists(slash_loc) Then
-                fso.CreateFolder(slash_loc)
+            If Not fso.FolderExists(masechet_dir) Then
+                fso.CreateFolder(masechet_dir)
             End If
             bCheckDir = True
         End If
-        save_as = slash_loc & "\" & fname
+        save_as = masechet_dir & "\" & fname
 
         'output
         stbar.Panels(1).Text = "Reading: " & fname
@@ -143,9 +143,9 @@ Partial Friend Class frmMain
 
  
     Private Sub GetFiles(ByRef prefix As String, ByRef nfrom As Short, ByRef nto As Short)
-        Const driverID As String = "B"
+        Const file_type As String = "B"
         Dim wtime As Integer
-        Dim d As clsHTTP = New clsHTTP(hlog)
+        Dim cHTTP As clsHTTP = New clsHTTP(hlog)
         Dim error_count As Integer = 0
         Dim f_page As Short
         Dim success As Boolean
@@ -164,9 +164,7 @@ Partial Friend Class frmMain
             'first delete any tmp files from location
             Dim bdir As New System.IO.DirectoryInfo(txtDir.Text)
             If bdir.Exists Then
-                Dim fdir() As System.IO.FileInfo
-                fdir = bdir.GetFiles("*.tmp")
-                For Each f As IO.FileInfo In fdir
+                For Each f As IO.FileInfo In bdir.GetFiles("*.tmp")
                     f.Delete()
                 Next
             End If
@@ -178,10 +176,10 @@ Partial Friend Class frmMain
                 For f_page = nfrom To nto
                     Dim fp As Short
                     For fp = 1 To 2
-                        Dim pos, FileName, tmpFile, real_name As String
+                        Dim pos, FileName, tmpFile, strURL As String
                         pos = IIf(fp = 1, "a", "b")
 
-                        get_fnames(f_page, txtURL.Text, music, prefix, pos, txtDir.Text, real_name, FileName)
+                        get_fnames(f_page, txtURL.Text, music, prefix, pos, txtDir.Text, strURL, FileName)
 
                         tmpFile = FileName & ".tmp"
 
@@ -189,7 +187,7 @@ Partial Friend Class frmMain
                         If File.Exists(FileName) Then
                             hlog.Log("The file: " & FileName & " is already in the PC's directory, download skipped")
                         Else
-                            Dim resultstr As String = download_file(d, driverID, tmpFile, real_name, stbar.Panels, hlog)
+                            Dim resultstr As String = download_file(cHTTP, file_type, tmpFile, strURL, stbar.Panels, hlog)
 
                             System.Windows.Forms.Application.DoEvents()
 
@@ -229,7 +227,7 @@ Partial Friend Class frmMain
         Catch ex As Exception
             hlog.Log("*** Encountered error: " & ex.Message)
         Finally
-            d = Nothing
+            cHTTP = Nothing
             bCheckDir = False
             hlog.WriteBlankLines(1)
             hlog.Log("Download Complete")
@@ -312,7 +310,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
-        OpenBrowser(CurDir() & "\readme.html")
+        OpenBrowser(CurDir() & "\" & cgHelpFile)
     End Sub
 
     Private Sub cbRetry_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbRetry.CheckedChanged
