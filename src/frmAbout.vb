@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 
-Imports Microsoft.win32
+Imports Microsoft.Win32
 
 Friend Class frmAbout
 	Inherits System.Windows.Forms.Form

@@ -32,9 +32,7 @@ Partial Class jLog
 	'Sets up the private log file
 	Public Sub InitPrivateLog(ByVal private_log_name As String)
 
-		Dim replaced As Boolean
 		Dim path As String
-		replaced = False
 		' A bare file name is placed in the current directory.
 		If System.IO.Path.GetDirectoryName(private_log_name).CompareTo(String.Empty) = 0 Then
 			path = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory, private_log_name)
@@ -46,17 +44,15 @@ Partial Class jLog
 		hlog = Nothing
 		If Not listbox Is Nothing Then listbox.Items.Clear()
 
-		Dim file_name As String
-		file_name = path
-		If System.IO.File.Exists(file_name) Then
-			Dim objFI As New System.IO.FileInfo(file_name)
+		If System.IO.File.Exists(path) Then
+			Dim objFI As New System.IO.FileInfo(path)
 			' Logs over 1,500,000 bytes are deleted, so the append below starts a new file.
 			If objFI.Length > 1500000 Then
-				System.IO.File.Delete(file_name) ' delete a very long log
+				System.IO.File.Delete(path) ' delete a very long log
 			End If
 		End If
 
-		hlog = System.IO.File.AppendText(file_name)
+		hlog = System.IO.File.AppendText(path)
 		Call WriteBlankLines(3)
 		hlog.WriteLine("Started log " & Now)
 		Call hlog.WriteLine("-".PadRight(40, "-"))

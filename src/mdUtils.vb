@@ -88,14 +88,12 @@ Partial Module mdUtils
 			hlog.Log("Downloading to: " & untemp(save_as))
 			cHTTP.DownloadFileBinary(save_as, strURL, code, ret_message)
 			If code <> "OK" Then
-				Dim iTime As Single
 				hlog.Log("Failed to download, will try again in 10 seconds")
 				hlog.Log(code)
 				hlog.Log(ret_message)
 				' WAIT 10 seconds before trying again.
 				For i = 1 To max_tries
-					iTime = 10
-					jWait(iTime)
+					jWait(10)
 					hlog.Log("Retrying to download to: " & untemp(save_as))
 					cHTTP.DownloadFileBinary(save_as, strURL, code, ret_message)
 					If code <> "OK" Then
@@ -168,13 +166,11 @@ Partial Module mdUtils
 		Dim lIDList As Integer
 		Dim sPath As String
 
-		Dim strTitle As String
-		strTitle = sTitle
 		' A copy of the title that stays until the dialog has closed.
-		Dim pTitle As IntPtr = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(strTitle)
+		Dim pTitle As IntPtr = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(sTitle)
 
 		With bi
-			.hWndOwner = CInt(frm.Handle.ToInt32)
+			.hWndOwner = frm.Handle.ToInt32
 			' The whole address in a 32-bit process; its low half, without an overflow, in a 64-bit one.
 			.lpszTitle = BitConverter.ToInt32(BitConverter.GetBytes(pTitle.ToInt64), 0)
 
@@ -201,11 +197,9 @@ Partial Module mdUtils
 
 	Public Function OpenBrowser(ByVal url As String) As Boolean
 		Dim nRet As Integer
-		'--- Is url pointing to web, do nor convert to file path ---
+		'--- Is url pointing to web, do not convert to file path ---
 		If InStr(1, url, "http", CompareMethod.Text) <> 1 Then
-			Dim new_url As String
-			new_url = to_url(url)
-			url = "file:///" & new_url
+			url = "file:///" & to_url(url)
 		End If
 
 		nRet = ShellExecute(0, "open", url, "", "", SW_SHOWNORMAL)
